@@ -123,7 +123,8 @@ Public Class TreeList
             End If
             Dim subNode As New ListViewItem
             If lastdir = "\" Then
-                subNode.Text = startfolder(i)
+                ' Under Mono the root's folders come back as "\/etc", so the name is taken as below.
+                subNode.Text = verz11(startfolder(i))
             Else
                 subNode.Text = verz11(startfolder(i))
             End If

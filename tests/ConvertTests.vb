@@ -3,6 +3,7 @@
 ''' A .cdb is read and written here in the stand-in's format, a DataSet with its schema.
 ''' </summary>
 Public Class ConvertTests
+    Implements IDisposable
     Private ReadOnly folder As String = NewFolder()
 
     ''' <summary>An XSD laid out as an Access export: a root element that holds the rows of Kunden.</summary>
@@ -139,5 +140,8 @@ Public Class ConvertTests
         Dim tables = ReadCdb(cdb)
         Assert.Equal({"1|Arp|1.5", "2|Berg|2.5"}, Rows(tables.Tables("Kunden")))
         Assert.Equal({"bleibt"}, Rows(tables.Tables("Alt")))
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(folder, True)
     End Sub
 End Class
