@@ -69,7 +69,7 @@ Public Module database
 
     ''' <summary>The last part of a path: a folder's own name.</summary>
     Public Function verz11(ByVal pfad As String) As String
-        Return datei12(CStr(pfad).TrimEnd("\"c, "/"c))
+        Return datei12(pfad.TrimEnd("\"c, "/"c))
     End Function
 
     Public Function GetFileAttributes(ByVal pfad As String) As Integer
