@@ -28,6 +28,16 @@ Public Class ConvertTests
         Return tables
     End Function
 
+    ''' <summary>Converts source into cdb through the main window, as a user does, and reads the .cdb back.</summary>
+    Private Function ConvertToCdb(ByVal source As String, ByVal cdb As String) As DataSet
+        Using window = StartForm1()
+            window.TextBox1.Text = source
+            window.TextBox2.Text = cdb
+            Assert.Contains("Create database successful.", CloseMessageBox(Sub() window.Button2.PerformClick()))
+        End Using
+        Return ReadCdb(cdb)
+    End Function
+
     Private Function Rows(ByVal table As DataTable) As String()
         Return table.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
@@ -51,12 +61,7 @@ Public Class ConvertTests
     <Fact>
     Public Sub XmlToCdbCreatesTheDatabaseWithTheRowsInTheOrderOfTheFirstColumn()
         Dim cdb = Path.Combine(folder, "neu.cdb")
-        Using window = StartForm1()
-            window.TextBox1.Text = WriteXml()
-            window.TextBox2.Text = cdb
-            Assert.Contains("Create database successful.", CloseMessageBox(Sub() window.Button2.PerformClick()))
-        End Using
-        Dim kunden = ReadCdb(cdb).Tables("Kunden")
+        Dim kunden = ConvertToCdb(WriteXml(), cdb).Tables("Kunden")
         Assert.Equal({GetType(Integer), GetType(String), GetType(Double)}, kunden.Columns.Cast(Of DataColumn)().Select(Function(c) c.DataType))
         Assert.Equal({"1|Arp|1.5", "2|Berg|2.5"}, Rows(kunden))
     End Sub
@@ -67,12 +72,7 @@ Public Class ConvertTests
         Dim txt = Path.Combine(folder, "liste.txt")
         File.WriteAllLines(txt, {"2;Berg;2.5", "1;Arp;1.5", "3;Cole;3"})
         Dim cdb = Path.Combine(folder, "liste.cdb")
-        Using window = StartForm1()
-            window.TextBox1.Text = txt
-            window.TextBox2.Text = cdb
-            Assert.Contains("Create database successful.", CloseMessageBox(Sub() window.Button2.PerformClick()))
-        End Using
-        Dim kunden = ReadCdb(cdb).Tables("Kunden")
+        Dim kunden = ConvertToCdb(txt, cdb).Tables("Kunden")
         Assert.Equal({"2|Berg|2.5", "1|Arp|1.5", "3|Cole|3"}, Rows(kunden))
         Assert.IsType(Of Integer)(kunden.Rows(0)("Nr"))
     End Sub
@@ -132,12 +132,7 @@ Public Class ConvertTests
     <Fact>
     Public Sub AnExistingTableIsReplacedWhileTheOtherTablesStay()
         Dim cdb = WriteCdb()
-        Using window = StartForm1()
-            window.TextBox1.Text = WriteXml()
-            window.TextBox2.Text = cdb
-            Assert.Contains("Create database successful.", CloseMessageBox(Sub() window.Button2.PerformClick()))
-        End Using
-        Dim tables = ReadCdb(cdb)
+        Dim tables = ConvertToCdb(WriteXml(), cdb)
         Assert.Equal({"1|Arp|1.5", "2|Berg|2.5"}, Rows(tables.Tables("Kunden")))
         Assert.Equal({"bleibt"}, Rows(tables.Tables("Alt")))
     End Sub
