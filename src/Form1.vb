@@ -96,7 +96,8 @@ Public Class Form1
 
 
         ' Any failing statement below is skipped and the next one runs, so the Drop Table on a
-        ' database that lacks the table does not stop the import.
+        ' database that lacks the table does not stop the import. Any other failure is kept in
+        ' MeldungTXT and shown instead of the success message.
         On Error Resume Next
         If TextBox1.Text = "" Then Exit Sub
         If TextBox2.Text = "" Then Exit Sub
@@ -130,6 +131,7 @@ Public Class Form1
 
         strPfad = verz12(dropfile) & datei8(dropfile) & ".xsd"
         Dim fileStream As FileStream = New FileStream(strPfad, FileMode.Open, FileAccess.Read)
+        If Err.Number <> 0 Then MeldungTXT = Err.Description
 
         Dim ds1 As DataSet = New DataSet()
         Dim reader As XmlTextReader = New XmlTextReader(fileStream)
@@ -142,6 +144,7 @@ Public Class Form1
         ' Tables(1), the second table of the schema, is imported, so the XSD must define at least
         ' two tables.
         tableName = ds1.Tables(1).TableName.ToString
+        If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
         Dim tbl As System.Data.DataTable
         tbl = ds1.Tables(tableName)
         dv.Table = tbl
@@ -168,8 +171,9 @@ Public Class Form1
         ' The table is dropped and created again on every run, so earlier rows in it are replaced.
         ' Other tables in an existing database are kept.
         rs.Open("Drop Table [" & tableName & "]", cn)
-
+        Err.Clear()
         rs.Open(sSQL3, cn)
+        If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
 
 
         Dim rows As Object
@@ -179,39 +183,50 @@ Public Class Form1
         rs.Close()
         rs.Open("SELECT * FROM [" & tableName & "]", cn, LockType:=3)
         sr = New System.IO.StreamReader(dropfile, Encoding.Default)
+        If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
+        i = 0
 
         Dim intzeichen As Object
-        Do
+        ' Without the schema, the table or the text file nothing is read.
+        If MeldungTXT = "" Then
+            Do
 
-            i = i + 1
-            linecount = linecount + 1
-            rs.AddNew()
-            currentfield = sr.ReadLine
-            intzeichen = sr.Peek
+                i = i + 1
+                linecount = linecount + 1
+                rs.AddNew()
+                currentfield = sr.ReadLine
+                intzeichen = sr.Peek
 
-            ' Fields are matched to table columns by position only. No quoting is handled, so a
-            ' semicolon inside a value starts a new field.
-            rowArray = currentfield.Split(";")
-            For ColCounter = 0 To rowArray.Length - 1
-                fieldnum = rowArray(ColCounter)
-                rs.Fields(ColCounter).Value = fieldnum
-                rs.Update()
-            Next
+                ' Fields are matched to table columns by position only. No quoting is handled, so a
+                ' semicolon inside a value starts a new field.
+                rowArray = currentfield.Split(";")
+                For ColCounter = 0 To rowArray.Length - 1
+                    fieldnum = rowArray(ColCounter)
+                    rs.Fields(ColCounter).Value = fieldnum
+                    rs.Update()
+                Next
+                If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
 
-            If linecount >= 100 Then linecount = 1
-            ProgressBar1.Value = linecount * 100 / 100
+                If linecount >= 100 Then linecount = 1
+                ProgressBar1.Value = linecount * 100 / 100
 
-            noOff()
-            Label8.Text = i
-            Me.Refresh()
-        Loop Until intzeichen = -1
+                noOff()
+                Label8.Text = i
+                Me.Refresh()
+            Loop Until intzeichen = -1
+        End If
         ProgressBar1.Value = 100
         sr.Close()
         mouse(0)
+        rs.Close()
+        cn.Close()
 
-        If System.IO.File.Exists(DbFile) = True Then
+        If MeldungTXT = "" And System.IO.File.Exists(DbFile) = True Then
             If Sprache = 0 Then MsgBox("Datenbankerstellung erfolgreich.", MsgBoxStyle.Information)
             If Sprache = 1 Then MsgBox("Create database successful.", MsgBoxStyle.Information)
+        Else
+            If Sprache = 0 Then MsgBox("Datenbankerstellung fehlgeschlagen." & vbCrLf & MeldungTXT, MsgBoxStyle.Critical)
+            If Sprache = 1 Then MsgBox("Create database failed." & vbCrLf & MeldungTXT, MsgBoxStyle.Critical)
         End If
 
     End Sub
@@ -258,6 +273,7 @@ Public Class Form1
         strPfad1 = verz12(dropfile) & datei8(dropfile) & ".xsd"
         Dim fileStream As FileStream = New FileStream(strPfad, FileMode.Open, FileAccess.Read)
         Dim fileStream1 As FileStream = New FileStream(strPfad1, FileMode.Open, FileAccess.Read)
+        If Err.Number <> 0 Then MeldungTXT = Err.Description
 
         Dim ds1 As DataSet = New DataSet()
         Dim reader As XmlTextReader = New XmlTextReader(fileStream1)
@@ -275,6 +291,7 @@ Public Class Form1
 
         Dim dv As DataView = New DataView
         tableName = ds1.Tables(1).TableName.ToString
+        If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
         Dim tbl As System.Data.DataTable
         tbl = ds1.Tables(tableName)
         ' Rows are inserted in the order of the first column ascending, not in file order.
@@ -301,8 +318,9 @@ Public Class Form1
         rs = New Recordset
 
         rs.Open("Drop Table [" & tableName & "]", cn)
-
+        Err.Clear()
         rs.Open(sSQL3, cn)
+        If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
 
 
         Dim rows As Object
@@ -325,6 +343,7 @@ Public Class Form1
                 rs.Update()
 
             Next
+            If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
             Label8.Text = i
             noOff()
             ' Example: with 4 rows the bar shows 25, 50, 75 and then 100. With 0 rows the loop
@@ -333,10 +352,15 @@ Public Class Form1
         Next
 
         mouse(0)
+        rs.Close()
+        cn.Close()
 
-        If System.IO.File.Exists(DbFile) = True Then
+        If MeldungTXT = "" And System.IO.File.Exists(DbFile) = True Then
             If Sprache = 0 Then MsgBox("Datenbankerstellung erfolgreich.", MsgBoxStyle.Information)
             If Sprache = 1 Then MsgBox("Create database successful.", MsgBoxStyle.Information)
+        Else
+            If Sprache = 0 Then MsgBox("Datenbankerstellung fehlgeschlagen." & vbCrLf & MeldungTXT, MsgBoxStyle.Critical)
+            If Sprache = 1 Then MsgBox("Create database failed." & vbCrLf & MeldungTXT, MsgBoxStyle.Critical)
         End If
 
 
@@ -469,7 +493,7 @@ Public Class Form1
             DH = ""
             For fi = 0 To rs.Fields.Count - 1
                 Saetze = rs.Fields(fi).Value
-                DH = DH & Chr(34) & Saetze & Chr(34)
+                DH = DH & Chr(34) & Replace(Saetze & "", Chr(34), Chr(34) & Chr(34)) & Chr(34)
                 If fi < rs.Fields.Count - 1 Then DH = DH & ";"
             Next fi
 
@@ -479,6 +503,8 @@ Public Class Form1
         Next
         sr.Flush()
         sr.Close()
+        rs.Close()
+        cn.Close()
         mouse(0)
 
     End Sub
@@ -505,6 +531,7 @@ Public Class Form1
         ' The first table is preselected, so Button3 has a table name without a user choice.
         ComboBox1.SelectedIndex = 0
         rsTables.Close()
+        cn.Close()
         TextBox3.SelectionStart = Len(TextBox3.Text)
 
     End Sub

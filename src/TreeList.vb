@@ -166,6 +166,7 @@ Public Class TreeList
         adir = Directory.Exists(pathx)
 
         If adir = False Then
+            maxx = 0
         Else
             bpath = Directory.GetDirectories(pathx, "*.*")
             maxy = 0
@@ -306,8 +307,7 @@ Public Class TreeList
                 End If
             End If
             If opensave = 2 Then
-                ' This test is case-sensitive, unlike the LCase check in readFiles.
-                If datei3(dropfile) <> "cdb" Then dropfile = dropfile & ".cdb"
+                If LCase(datei3(dropfile)) <> "cdb" Then dropfile = dropfile & ".cdb"
                 If TT = False Then T2.Text = dropfile Else T4.Text = dropfile
             End If
             Me.Hide()
@@ -368,9 +368,11 @@ Public Class TreeList
         Dim ai, x
         Dim dpfad
         x = 0
+        dpfad = "\"
 
         ' Worked example: "\A\B" loses its last character and becomes "\A\". The backward scan
-        ' finds the backslash at position 1 and returns "\A".
+        ' finds the backslash at position 1 and returns "\A". A folder just below the root, as
+        ' "\A\", gives the root "\".
         dateipfad = Mid(dateipfad, 1, Len(dateipfad) - 1)
         For zaehler = Len(dateipfad) - 2 To 1 Step -1
             If (Mid(dateipfad, zaehler, 1)) = "\" Then

@@ -31,11 +31,12 @@ Public Module database
 
     ''' <summary>
     ''' Keeps the device awake during a long conversion. Where coredll does not exist, the error is
-    ''' skipped and the conversion goes on.
+    ''' skipped and cleared, so the conversion goes on and does not take it for its own.
     ''' </summary>
     Public Sub noOff()
         On Error Resume Next
         SystemIdleTimerReset()
+        Err.Clear()
     End Sub
 
     ' The path helpers take "\" as well as "/" as a separator.

@@ -18,6 +18,12 @@ Namespace InTheHand.AdoceNet
             Data = tables
         End Sub
 
+        ''' <summary>Lets the file go: its tables are dropped from memory and nothing more is written.</summary>
+        Public Sub Close()
+            FilePath = Nothing
+            Data = New DataSet("cdb")
+        End Sub
+
         Friend Sub Save()
             Using stream As New IO.FileStream(FilePath, IO.FileMode.Create)
                 Data.WriteXml(stream, XmlWriteMode.WriteSchema)

@@ -7,11 +7,11 @@ Public Class ConvertTests
     Private ReadOnly folder As String = NewFolder()
 
     ''' <summary>An XSD laid out as an Access export: a root element that holds the rows of Kunden.</summary>
-    Private Sub WriteSchema(ByVal baseName As String)
+    Private Sub WriteSchema(ByVal baseName As String, Optional ByVal preisType As String = "double")
         File.WriteAllText(Path.Combine(folder, baseName & ".xsd"),
             "<xsd:schema xmlns:xsd='http://www.w3.org/2001/XMLSchema'>" &
             "<xsd:element name='dataroot'><xsd:complexType><xsd:sequence><xsd:element ref='Kunden' maxOccurs='unbounded'/></xsd:sequence></xsd:complexType></xsd:element>" &
-            "<xsd:element name='Kunden'><xsd:complexType><xsd:sequence><xsd:element name='Nr' type='xsd:int'/><xsd:element name='Name' type='xsd:string'/><xsd:element name='Preis' type='xsd:double'/></xsd:sequence></xsd:complexType></xsd:element>" &
+            "<xsd:element name='Kunden'><xsd:complexType><xsd:sequence><xsd:element name='Nr' type='xsd:int'/><xsd:element name='Name' type='xsd:string'/><xsd:element name='Preis' type='xsd:" & preisType & "'/></xsd:sequence></xsd:complexType></xsd:element>" &
             "</xsd:schema>")
     End Sub
 
@@ -28,13 +28,17 @@ Public Class ConvertTests
         Return tables
     End Function
 
-    ''' <summary>Converts source into cdb through the main window, as a user does, and reads the .cdb back.</summary>
-    Private Function ConvertToCdb(ByVal source As String, ByVal cdb As String) As DataSet
+    ''' <summary>Converts source into cdb through the main window, as a user does, and returns the message shown.</summary>
+    Private Function RunConversion(ByVal source As String, ByVal cdb As String) As String
         Using window = StartForm1()
             window.TextBox1.Text = source
             window.TextBox2.Text = cdb
-            Assert.Contains("Create database successful.", CloseMessageBox(Sub() window.Button2.PerformClick()))
+            Return CloseMessageBox(Sub() window.Button2.PerformClick())
         End Using
+    End Function
+
+    Private Function ConvertToCdb(ByVal source As String, ByVal cdb As String) As DataSet
+        Assert.Contains("Create database successful.", RunConversion(source, cdb))
         Return ReadCdb(cdb)
     End Function
 
@@ -127,6 +131,23 @@ Public Class ConvertTests
         End Using
         Assert.False(File.Exists(cdb))
         Assert.False(File.Exists(csv))
+    End Sub
+
+    <Fact>
+    Public Sub AFailedConversionShowsItsErrorInsteadOfSuccess()
+        Dim cdb = Path.Combine(folder, "fehler.cdb")
+        WriteSchema("ohnetext")
+        Dim shown = RunConversion(Path.Combine(folder, "ohnetext.txt"), cdb)
+        Assert.Contains("Create database failed.", shown)
+        Assert.Contains("ohnetext.txt", shown)
+        Assert.Empty(ReadCdb(cdb).Tables("Kunden").Rows)
+        Assert.Contains("ohneschema.xsd", RunConversion(Path.Combine(folder, "ohneschema.xml"), cdb))
+        WriteSchema("dezimal", "decimal")
+        File.WriteAllText(Path.Combine(folder, "dezimal.xml"), "<dataroot><Kunden><Nr>1</Nr><Name>Arp</Name><Preis>1.5</Preis></Kunden></dataroot>")
+        Assert.Contains("Create database failed.", RunConversion(Path.Combine(folder, "dezimal.xml"), cdb))
+        WriteSchema("wert")
+        File.WriteAllLines(Path.Combine(folder, "wert.txt"), {"1;Arp;1.5", "zwei;Berg;2.5"})
+        Assert.Contains("Create database failed.", RunConversion(Path.Combine(folder, "wert.txt"), cdb))
     End Sub
 
     <Fact>

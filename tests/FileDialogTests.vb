@@ -95,6 +95,7 @@ Public Class FileDialogTests
             Assert.Equal({"\Temp\", "\Temp\", "\"}, {"\Temp", "\Temp\", "\"}.Select(Function(p) CStr(dialog.dropVerz(p))))
             Assert.Equal("\tmp\data", dialog.verz10("\tmp\data\sub"))
             Assert.Equal("\tmp", dialog.verz10("\tmp\data\"))
+            Assert.Equal("\", dialog.verz10("\tmp\"))
         End Using
     End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
