@@ -202,8 +202,8 @@ Public Class TreeList
         ' TextBox1 holds the search pattern. Any change to it, including picking a ComboBox1
         ' entry, reloads the whole list through TextBox1_TextChanged.
         Dim fi() As FileInfo = di.GetFiles(TextBox1.Text)
-        Dim myReverser As New myReverserClass()  ' IComparer
-        Array.Sort(fi, 0, fi.Length, myReverser)
+        Dim nameComparer As New FileNameComparer()
+        Array.Sort(fi, 0, fi.Length, nameComparer)
 
         For Each item As FileInfo In fi
             Dim item2 As New ListViewItem

@@ -97,7 +97,7 @@ Public Module msgbox_bas
 End Module
 
 ''' <summary>Orders the files of the dialog by name, case-insensitive.</summary>
-Public Class myReverserClass
+Public Class FileNameComparer
     Implements IComparer
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
