@@ -567,8 +567,8 @@ Public Class Form1
         HelpTXT1 = New System.IO.StreamReader(HelpFile, Encoding.Default)
         HelpTxt = HelpTXT1.ReadToEnd
         HelpTXT1.Close()
-        If Sprache = 0 Then msgbox_bas.MsgBoxB(HelpTxt, 32, "Hilfe...")
-        If Sprache = 1 Then msgbox_bas.MsgBoxB(HelpTxt, 32, "Help...")
+        If Sprache = 0 Then msgbox_bas.MsgBoxB(HelpTxt, MsgBoxStyle.Question, "Hilfe...")
+        If Sprache = 1 Then msgbox_bas.MsgBoxB(HelpTxt, MsgBoxStyle.Question, "Help...")
     End Sub
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click

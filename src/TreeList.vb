@@ -428,7 +428,7 @@ Public Class TreeList
             gg = "My "
         End If
         ' The device name becomes the text of the root item.
-        Dim dd = Trim(GetRegKeyX(-2147483646, "\Ident", "Name"))
+        Dim dd = Trim(GetRegKeyX(Microsoft.Win32.RegistryHive.LocalMachine, "\Ident", "Name"))
         Geraet = gg & dd
         TextBox2.Text = datei12(dropfile)
         targetDirectory = lesenDIR()

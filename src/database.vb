@@ -77,9 +77,9 @@ Public Module database
         Return IO.File.GetAttributes(pfad)
     End Function
 
-    ''' <summary>A registry value, "" where it is missing. -2147483646 is HKEY_LOCAL_MACHINE.</summary>
-    Public Function GetRegKeyX(ByVal hive As Integer, ByVal key As String, ByVal valueName As String) As String
-        Dim root = Microsoft.Win32.RegistryKey.OpenBaseKey(CType(hive, Microsoft.Win32.RegistryHive), Microsoft.Win32.RegistryView.Default)
+    ''' <summary>A registry value, "" where it is missing.</summary>
+    Public Function GetRegKeyX(ByVal hive As Microsoft.Win32.RegistryHive, ByVal key As String, ByVal valueName As String) As String
+        Dim root = Microsoft.Win32.RegistryKey.OpenBaseKey(hive, Microsoft.Win32.RegistryView.Default)
         Dim found = root.OpenSubKey(key.TrimStart("\"c))
         If found Is Nothing Then Return ""
         Return CStr(found.GetValue(valueName, ""))
@@ -91,7 +91,7 @@ Public Module database
 End Module
 
 Public Module msgbox_bas
-    Public Sub MsgBoxB(ByVal prompt As String, ByVal buttons As Integer, ByVal title As String)
+    Public Sub MsgBoxB(ByVal prompt As String, ByVal buttons As MsgBoxStyle, ByVal title As String)
         MsgBox(prompt, buttons, title)
     End Sub
 End Module
