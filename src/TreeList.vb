@@ -106,28 +106,21 @@ Public Class TreeList
             ListView1.Items.Add(rootNode)
         Else
             Dim rootNode As New ListViewItem
-            rootNode.Text = CStr(Geraet)
+            rootNode.Text = Geraet
             rootNode.ImageIndex = 4
             ListView1.Items.Add(rootNode)
         End If
 
         For i = 1 To maxx
             Dim changex
-            Dim changey
             If DriveExist(startfolder(i)) Then
                 changex = 2
-                changey = 3
             Else
                 changex = 0
-                changey = 1
             End If
             Dim subNode As New ListViewItem
-            If lastdir = "\" Then
-                ' Under Mono the root's folders come back as "\/etc", so the name is taken as below.
-                subNode.Text = verz11(startfolder(i))
-            Else
-                subNode.Text = verz11(startfolder(i))
-            End If
+            ' verz11 keeps the folder's own name, also where Mono gives the root's folders as "\/etc".
+            subNode.Text = verz11(startfolder(i))
             subNode.ImageIndex = changex
             ListView1.Items.Add(subNode)
         Next
@@ -138,10 +131,8 @@ Public Class TreeList
 
     Function DriveExist(ByVal verzeichnis) As Boolean
         On Error Resume Next
-        Dim retPath As String
-        retPath = verzeichnis
         Dim getX, scanflag
-        getX = GetFileAttributes(retPath)
+        getX = GetFileAttributes(verzeichnis)
         ' Only an attribute value of exactly 272 counts. Any other combination, including an
         ' error return, gives False.
         If getX = 272 Then
@@ -208,8 +199,7 @@ Public Class TreeList
         For Each item As FileInfo In fi
             Dim item2 As New ListViewItem
             ListView1.Items.Add(item2)
-            Dim sp6 = datei3(item.FullName)
-            If LCase(sp6) = "cdb" Then
+            If LCase(datei3(item.FullName)) = "cdb" Then
                 item2.ImageIndex = 5
             Else
                 item2.ImageIndex = 6
@@ -237,8 +227,7 @@ Public Class TreeList
             maxx = maxx + 1
             Dim subNode As New ListViewItem
             ListView1.Items.Add(subNode)
-            Dim sp6 = datei3(eintrag)
-            If LCase(sp6) = "cdb" Then
+            If LCase(datei3(eintrag)) = "cdb" Then
                 subNode.ImageIndex = 5
             Else
                 subNode.ImageIndex = 6
@@ -287,9 +276,7 @@ Public Class TreeList
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         On Error Resume Next
         InputPanel1.Enabled = False
-        Dim fehler As Double
-        fehler = Err.Number
-        If fehler = 0 Then
+        If Err.Number = 0 Then
             ' dropVerz guarantees exactly one backslash between the folder and the typed name.
             ' The folder is saved for the next time the dialog opens.
             dropfile = dropVerz(lastdir) & TextBox2.Text
@@ -315,13 +302,12 @@ Public Class TreeList
     End Sub
 
     Function dropVerz(ByVal pfad)
-        Dim apfad = pfad
         ' Adds a trailing backslash only when the path lacks one, so "\Temp" becomes "\Temp\"
         ' and "\" stays "\".
-        If Mid(CStr(apfad), Len(apfad)) <> "\" Then
-            dropVerz = apfad & "\"
+        If Mid(pfad, Len(pfad)) <> "\" Then
+            dropVerz = pfad & "\"
         Else
-            dropVerz = apfad
+            dropVerz = pfad
         End If
     End Function
 
@@ -330,13 +316,11 @@ Public Class TreeList
         If powerTree = False Then Exit Sub
         Dim auswahl
         Dim so
-        Dim fehler As Double
         ' With nothing selected this index raises an error. Under Resume Next the Err check
         ' below then exits.
         so = ListView1.SelectedIndices(0)
         auswahl = ListView1.Items.Item(so).Text
-        fehler = Err.Number
-        If fehler <> 0 Then Exit Sub
+        If Err.Number <> 0 Then Exit Sub
         ' The root item carries the device name and is not a folder, so selecting it does
         ' nothing.
         If auswahl = Geraet Then Exit Sub
@@ -395,8 +379,7 @@ Public Class TreeList
     End Sub
 
     Private Sub InputPanel1_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InputPanel1.EnabledChanged
-        Dim aa = InputPanel1.Enabled
-        If aa = True Then
+        If InputPanel1.Enabled Then
             ' Shrinks the list by 80 pixels while the soft input panel is shown.
             ListView1.Height = Me.Height - ListView1.Top + 1 - 80
         Else
@@ -428,8 +411,7 @@ Public Class TreeList
             gg = "My "
         End If
         ' The device name becomes the text of the root item.
-        Dim dd = Trim(GetRegKeyX(Microsoft.Win32.RegistryHive.LocalMachine, "\Ident", "Name"))
-        Geraet = gg & dd
+        Geraet = gg & Trim(GetRegKeyX(Microsoft.Win32.RegistryHive.LocalMachine, "\Ident", "Name"))
         TextBox2.Text = datei12(dropfile)
         targetDirectory = lesenDIR()
         LoadTree()
