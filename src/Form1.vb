@@ -121,10 +121,6 @@ Public Class Form1
             rs3.Close()
         End If
 
-        If Err.Number <> 0 Then
-
-        End If
-
         Dim MeldungTXT As Object
         MeldungTXT = ""
         Dim strPfad As Object
@@ -140,25 +136,16 @@ Public Class Form1
         fileStream.Close()
 
 
-        Dim dv As DataView = New DataView
         ' Tables(1), the second table of the schema, is imported, so the XSD must define at least
         ' two tables.
         tableName = ds1.Tables(1).TableName.ToString
         If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
-        Dim tbl As System.Data.DataTable
-        tbl = ds1.Tables(tableName)
-        dv.Table = tbl
-        dv.Sort = ds1.Tables(1).Columns(0).ColumnName & " ASC"
-        dv.AllowNew = True
-        dv.AllowDelete = True
 
         Dim sSQL1 As String
         ' The last column of the schema table is never created. The copy loop in convertXML uses
         ' the same bound, so field index j lines up with rs.Fields(j).
         For i = 0 To (ds1.Tables(1).Columns.Count - 2)
-            Dim Spalte As Object
-            Spalte = convertTX(ds1.Tables(1).Columns(i).DataType.Name)
-            sSQL1 = sSQL1 & "[" & ds1.Tables(1).Columns(i).ColumnName & "] " & Spalte
+            sSQL1 = sSQL1 & "[" & ds1.Tables(1).Columns(i).ColumnName & "] " & convertTX(ds1.Tables(1).Columns(i).DataType.Name)
             If i < (ds1.Tables(1).Columns.Count - 2) Then sSQL1 = sSQL1 & ","
         Next
         sSQL3 = "create table [" & tableName & "] (" & sSQL1 & ")"
@@ -175,9 +162,6 @@ Public Class Form1
         rs.Open(sSQL3, cn)
         If Err.Number <> 0 And MeldungTXT = "" Then MeldungTXT = Err.Description
 
-
-        Dim rows As Object
-        rows = dv.Count
 
         Err.Clear()
         rs.Close()
@@ -258,10 +242,6 @@ Public Class Form1
             rs3.Close()
         End If
 
-        If Err.Number <> 0 Then
-
-        End If
-
 
         Dim MeldungTXT As Object
         MeldungTXT = ""
@@ -281,11 +261,9 @@ Public Class Form1
         reader.Close()
         fileStream1.Close()
 
-        Dim reader1 As XmlTextReader = New XmlTextReader(fileStream)
         ' ReadXml after ReadXmlSchema loads the data into the tables already defined, so the
         ' column types come from the XSD.
         ds1.ReadXml(dropfile)
-        reader1.Close()
         fileStream.Close()
 
 
@@ -304,9 +282,7 @@ Public Class Form1
         ' The last schema column is left out here and again in the copy loop at the same bound,
         ' which keeps column j equal to rs.Fields(j).
         For i = 0 To (ds1.Tables(1).Columns.Count - 2)
-            Dim Spalte As Object
-            Spalte = convertTX(ds1.Tables(1).Columns(i).DataType.Name)
-            sSQL1 = sSQL1 & "[" & ds1.Tables(1).Columns(i).ColumnName & "] " & Spalte
+            sSQL1 = sSQL1 & "[" & ds1.Tables(1).Columns(i).ColumnName & "] " & convertTX(ds1.Tables(1).Columns(i).DataType.Name)
             If i < (ds1.Tables(1).Columns.Count - 2) Then sSQL1 = sSQL1 & ","
         Next
         sSQL3 = "create table [" & tableName & "] (" & sSQL1 & ")"
@@ -467,33 +443,26 @@ Public Class Form1
         Err.Clear()
         rs = New Recordset
 
-        Dim cnt As Object
-        cnt = ComboBox1.Text
-        rs.Open("SELECT * FROM [" & cnt & "]", cn, LockType:=3)
+        rs.Open("SELECT * FROM [" & ComboBox1.Text & "]", cn, LockType:=3)
         Dim numrs As Object
         numrs = rs.Count
         Dim DH As String
         Dim sr As System.IO.StreamWriter
         sr = New System.IO.StreamWriter(CsvFile, False, System.Text.Encoding.Default)
         For fi = 0 To rs.Fields.Count - 1
-            Dim Namen As Object
-            Namen = rs.Fields(fi).Name
             ' The header holds every field name in double quotes, separated by semicolons. Data
             ' lines use the same format.
-            DH = DH & Chr(34) & Namen & Chr(34)
+            DH = DH & Chr(34) & rs.Fields(fi).Name & Chr(34)
             If fi < rs.Fields.Count - 1 Then DH = DH & ";"
         Next fi
         sr.WriteLine(DH)
 
         ' Record positions run from 1 to rs.Count, matching AbsolutePosition.
         For rw = 1 To numrs
-            Dim Saetze As Object
-
             rs.AbsolutePosition = rw
             DH = ""
             For fi = 0 To rs.Fields.Count - 1
-                Saetze = rs.Fields(fi).Value
-                DH = DH & Chr(34) & Replace(Saetze & "", Chr(34), Chr(34) & Chr(34)) & Chr(34)
+                DH = DH & Chr(34) & Replace(rs.Fields(fi).Value & "", Chr(34), Chr(34) & Chr(34)) & Chr(34)
                 If fi < rs.Fields.Count - 1 Then DH = DH & ";"
             Next fi
 
